@@ -16,15 +16,18 @@ Public Class Frm2
         ' them.
         AddHandler Me.CheckBox1.CheckedChanged, AddressOf CheckBox1_CheckedChanged
         AddHandler Me.CheckBox2.CheckedChanged, AddressOf CheckBox2_CheckedChanged
-        AddHandler Me.CheckBox2.CheckedChanged, AddressOf CheckBox2_CheckedChanged
+        AddHandler Me.CheckBox3.CheckedChanged, AddressOf CheckBox3_CheckedChanged
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.FrmParent.NeedTemplate = Me.CheckBox1.Checked
     End Sub
 
     Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.FrmParent.NeedDemo = Me.CheckBox2.Checked
     End Sub
 
     Private Sub CheckBox3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.FrmParent.NeedDBupdate = Me.CheckBox3.Checked
     End Sub
 End Class
