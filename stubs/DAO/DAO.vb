@@ -15,6 +15,7 @@ End Class
 
 Public Class Database
     Private Connection As SqliteConnection
+    Private Commands As New List(Of SqliteCommand)
 
     Friend Sub New(ByVal Name As String)
         Connection = New SqliteConnection("Data Source=" & Name)
@@ -23,6 +24,7 @@ Public Class Database
 
     Friend Function Command(ByVal Sql As String, ParamArray Values() As Object) As SqliteCommand
         Dim Cmd As New SqliteCommand(Sql, Connection)
+        Commands.Add(Cmd)
         For i = 0 To Values.Length - 1
             Cmd.Parameters.AddWithValue("@p" & i, Values(i))
         Next
@@ -53,7 +55,11 @@ Public Class Database
         Return New QueryDef(Me, Name)
     End Function
 
+    ''' <summary>
+    ''' Releases the file, as Jet does: SQLite keeps it open while a command is not disposed.
+    ''' </summary>
     Public Sub Close()
+        Commands.ForEach(Sub(Cmd) Cmd.Dispose())
         Connection.Close()
     End Sub
 End Class
