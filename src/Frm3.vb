@@ -180,8 +180,8 @@ lLabel3:
             rSet.Update()
             rSet.Close()
             rSet = DB.OpenRecordset("DocumentParamNames", RecordsetTypeEnum.dbOpenDynaset)
-            ' Only the IDs of newly added "гос_номер" (i = 1) and "марка" (i = 6) are kept. If
-            ' they already existed, MasterId and RepMarMasterId stay 0.
+            ' The ID of "гос_номер" (i = 1) is kept only when it is added now; if it already
+            ' existed, MasterId stays 0. The ID of "марка" (i = 6) is kept either way.
             For i = 1 To 6
                 Select Case i
                     Case 1 : s = "гос_номер"
@@ -205,6 +205,8 @@ lLabel3:
                         rSet.MoveLast()
                         RepMarMasterId = CInt(rSet.Fields("ID").Value)
                     End If
+                ElseIf i = 6 Then
+                    RepMarMasterId = CInt(rSet.Fields("ID").Value)
                 End If
             Next
             rSet.Close()

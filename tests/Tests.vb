@@ -210,6 +210,7 @@ Module Tests
         Check(Captions.Count = 0, "no error on the second run")
         Check(CLng(Scalar(DB, "SELECT count(*) FROM RowParamNames WHERE ParamName = 'Мастер'")) = 1 And CLng(Scalar(DB, "SELECT count(*) FROM DocumentParamNames WHERE ParamName = 'гос_номер'")) = 1, "no second Мастер or гос_номер")
         Check(CLng(Scalar(DB, "SELECT count(*) FROM ColumnSetup")) = 7, "no column set up twice")
+        Check(CStr(Scalar(DB, "SELECT group_concat(ItemID) FROM ReportARows JOIN ReportA ON RepID = ReportA.ID WHERE TextName LIKE 'Марка%' AND Param = 'Documents'")) = CStr(Scalar(DB, "SELECT ID FROM DocumentParamNames WHERE ParamName = 'марка'")), "brand report row points at марка on a rerun")
     End Sub
 
     Public Sub TestMissingDatabaseFallsBackToHints()
