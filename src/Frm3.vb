@@ -124,12 +124,13 @@ lLabel3:
         If Not FrmParent.NeedDBupdate Then Return False
         Dim AmtID, MasterId, RepMarMasterId As Integer
         Dim s As String
+        Dim DB As Database
         Try
             Dim R As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Zenrefen\Predprinim4\Dblast", False)
             If R Is Nothing Then Return False
             DBname = CStr(R.GetValue("Last1"))
             R.Close()
-            Dim DB As Database, DBEng As DBEngine
+            Dim DBEng As DBEngine
             DBEng = New DBEngine()
             ' The database path is whatever Last1 holds. An absent value gives an empty path, and
             ' OpenDatabase then throws into the Catch below.
@@ -403,7 +404,8 @@ lLabel3:
             Return True
         Catch ex As Exception
             ' Any error aborts the remaining steps. Queries and rows already written are not
-            ' rolled back.
+            ' rolled back. Closing the database also closes its open recordsets.
+            If DB IsNot Nothing Then DB.Close()
             MsgBox(ex.Message, , "Ошибка при изменении текущей базы (" & IO.Path.GetFileName(DBname) & ")")
             Return False
         End Try
