@@ -17,7 +17,7 @@ Public Class Frm1
 			Exit Function
 		End If
         ' The parent gets the folder only if Predpr.exe is in it.
-        If System.IO.File.Exists(PredprFoldStr & "\Predpr.exe") Then
+        If File.Exists(PredprFoldStr & "\Predpr.exe") Then
 			FrmParent.FolderPredpr = PredprFoldStr
 			SaveClose = True
 		Else
@@ -27,7 +27,7 @@ Public Class Frm1
 		End If
 	End Function
 	
-	Private Sub Frm2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub Frm1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Dim ProgFilesStr As String
 		' A folder the parent already knows is shown unchecked. SaveClose verifies it later.
 		If FrmParent.FolderPredpr = "" Then
@@ -48,7 +48,6 @@ Public Class Frm1
 	End Sub
 	
 	Private Sub ButFind_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButFind.Click
-		Dim ParentFolder As String
 		Dim DrivesList() As String
 		Dim DrivStr, FolderAppStr As String
 		
@@ -56,8 +55,7 @@ Public Class Frm1
 		DrivesList = Directory.GetLogicalDrives()
 		' The first drive, in the order returned, that holds Predpr.exe wins.
 		For	Each DrivStr In DrivesList
-			ParentFolder = DrivStr
-			FolderAppStr = GetAppFolder(ParentFolder)
+			FolderAppStr = GetAppFolder(DrivStr)
 			If Not FolderAppStr = "" Then
 				PredprFoldStr = FolderAppStr
 				GoTo FoundPredpr
