@@ -31,7 +31,7 @@ Public Class Frm3
             Txt = "Файлы не были скопированы/обновлены. Попробуйте закрыть программу ""Предприниматель"" и повторить попытку."
             ' The jump skips the "Настройки добавлены" status and the focus call, but still shows
             ' the close button and the message.
-            GoTo lLabel3
+            GoTo ShowResult
         End If
         If DBupdate() Then
             Txt = "В текущую базу данных (" & IO.Path.GetFileName(DBname) & ") были внесены изменения." & Environment.NewLine
@@ -54,7 +54,7 @@ Public Class Frm3
         End If
         LabelInfo.Text = "Настройки добавлены"
         Button2.TabStop = True : Button2.Focus()
-lLabel3:
+ShowResult:
         Button2.Visible = True
         Label1.Text = Txt
 
@@ -122,7 +122,7 @@ lLabel3:
     ''' </summary>
     Private Function DBupdate() As Boolean
         If Not FrmParent.NeedDBupdate Then Return False
-        Dim AmtID, MasterId, RepMarMasterId As Integer
+        Dim ParentID, MasterId, BrandParamId As Integer
         Dim s As String
         Dim DB As Database
         Try
@@ -146,15 +146,15 @@ lLabel3:
                 ' moves to the new row, which is expected to be last, so its ID can be read.
                 rSet.MoveLast()
             End If
-            AmtID = CInt(rSet.Fields("ID").Value)
+            ParentID = CInt(rSet.Fields("ID").Value)
             rSet.Close()
             rSet = DB.OpenRecordset("BlankFormRows", RecordsetTypeEnum.dbOpenDynaset)
             ' UA and RU rows share one recordset. FileProgramm is rewritten whether the row is new
             ' or existing.
-            rSet.FindFirst("BlankID=" & AmtID & " and TypeID=2 and Langv='UA'")
+            rSet.FindFirst("BlankID=" & ParentID & " and TypeID=2 and Langv='UA'")
             If rSet.NoMatch Then
                 rSet.AddNew()
-                rSet.Fields("BlankID").Value = AmtID
+                rSet.Fields("BlankID").Value = ParentID
                 rSet.Fields("TypeID").Value = 2
                 rSet.Fields("Langv").Value = "UA"
             Else
@@ -162,10 +162,10 @@ lLabel3:
             End If
             rSet.Fields("FileProgramm").Value = "Заказ_наряд.bk"
             rSet.Update()
-            rSet.FindFirst("BlankID=" & AmtID & " and TypeID=2 and Langv='RU'")
+            rSet.FindFirst("BlankID=" & ParentID & " and TypeID=2 and Langv='RU'")
             If rSet.NoMatch Then
                 rSet.AddNew()
-                rSet.Fields("BlankID").Value = AmtID
+                rSet.Fields("BlankID").Value = ParentID
                 rSet.Fields("TypeID").Value = 2
                 rSet.Fields("Langv").Value = "RU"
             Else
@@ -177,7 +177,7 @@ lLabel3:
             rSet = DB.OpenRecordset("BuhTempls", RecordsetTypeEnum.dbOpenDynaset)
             rSet.FindFirst("ID=101")
             rSet.Edit()
-            rSet.Fields("BlankID").Value = AmtID
+            rSet.Fields("BlankID").Value = ParentID
             rSet.Update()
             rSet.Close()
             rSet = DB.OpenRecordset("DocumentParamNames", RecordsetTypeEnum.dbOpenDynaset)
@@ -204,10 +204,10 @@ lLabel3:
                     End If
                     If i = 6 Then
                         rSet.MoveLast()
-                        RepMarMasterId = CInt(rSet.Fields("ID").Value)
+                        BrandParamId = CInt(rSet.Fields("ID").Value)
                     End If
                 ElseIf i = 6 Then
-                    RepMarMasterId = CInt(rSet.Fields("ID").Value)
+                    BrandParamId = CInt(rSet.Fields("ID").Value)
                 End If
             Next
             rSet.Close()
@@ -225,21 +225,21 @@ lLabel3:
                 rSet.Update()
                 rSet.MoveLast()
             End If
-            AmtID = CInt(rSet.Fields("ID").Value)
+            ParentID = CInt(rSet.Fields("ID").Value)
             rSet.Close()
             rSet = DB.OpenRecordset("ReportARows", RecordsetTypeEnum.dbOpenDynaset)
-            rSet.FindFirst("RepID=" & AmtID & " and ItemID=" & RepMarMasterId & " and Param='Documents'")
+            rSet.FindFirst("RepID=" & ParentID & " and ItemID=" & BrandParamId & " and Param='Documents'")
             If rSet.NoMatch Then
                 rSet.AddNew()
-                rSet.Fields("RepID").Value = AmtID
-                rSet.Fields("ItemID").Value = RepMarMasterId
+                rSet.Fields("RepID").Value = ParentID
+                rSet.Fields("ItemID").Value = BrandParamId
                 rSet.Fields("Param").Value = "Documents"
                 rSet.Update()
             End If
-            rSet.FindFirst("RepID=" & AmtID & " and ItemID=11")
+            rSet.FindFirst("RepID=" & ParentID & " and ItemID=11")
             If rSet.NoMatch Then
                 rSet.AddNew()
-                rSet.Fields("RepID").Value = AmtID
+                rSet.Fields("RepID").Value = ParentID
                 rSet.Fields("ItemID").Value = 11
                 rSet.Update()
             End If
@@ -322,21 +322,21 @@ lLabel3:
                 rSet.Update()
                 rSet.MoveLast()
             End If
-            AmtID = CInt(rSet.Fields("ID").Value)
+            ParentID = CInt(rSet.Fields("ID").Value)
             rSet.Close()
             rSet = DB.OpenRecordset("ReportARows", RecordsetTypeEnum.dbOpenDynaset)
-            rSet.FindFirst("RepID=" & AmtID & " and ItemID=" & MasterId & " and Param='Rows'")
+            rSet.FindFirst("RepID=" & ParentID & " and ItemID=" & MasterId & " and Param='Rows'")
             If rSet.NoMatch Then
                 rSet.AddNew()
-                rSet.Fields("RepID").Value = AmtID
+                rSet.Fields("RepID").Value = ParentID
                 rSet.Fields("ItemID").Value = MasterId
                 rSet.Fields("Param").Value = "Rows"
                 rSet.Update()
             End If
-            rSet.FindFirst("RepID=" & AmtID & " and ItemID=10")
+            rSet.FindFirst("RepID=" & ParentID & " and ItemID=10")
             If rSet.NoMatch Then
                 rSet.AddNew()
-                rSet.Fields("RepID").Value = AmtID
+                rSet.Fields("RepID").Value = ParentID
                 rSet.Fields("ItemID").Value = 10
                 rSet.Update()
             End If
