@@ -47,7 +47,7 @@ Public Class Frm3
                 If Not .NeedTemplate And .NeedDemo Then
                     Txt = "Можно открыть демонстрационный пример ""СТАНЦИЯ_ТЕХ_ОБСЛУЖИВАНИЯ"" (Файл/Примеры)."
                 End If
-                If FrmParent.NeedTemplate And FrmParent.NeedDemo Then
+                If .NeedTemplate And .NeedDemo Then
                     Txt = "Создайте новую базу данных (Файл/Создать)" & Environment.NewLine & "или откройте демонстрационную (Файл/Примеры)."
                 End If
             End With
@@ -298,7 +298,6 @@ ShowResult:
                 rSet.Fields("UserID").Value = 1
                 rSet.Fields("Form").Value = "FrmNakl_out"
                 rSet.Fields("Column").Value = MasterId
-                rSet.Fields("Caption").Value = "Мастер"
                 rSet.Fields("Caption").Value = "Мастер"
                 rSet.Fields("Show").Value = -1
                 rSet.Fields("Width").Value = 110
