@@ -52,7 +52,7 @@ Public Class FrmMain
 #End Region
 #Region "Функции"
     ''' <summary>
-    ''' Переход к своедующему/предыдущему шагу
+    ''' Переход к следующему/предыдущему шагу
     ''' 1 - Вперед
     ''' -1 - Назад
     ''' </summary>
@@ -92,8 +92,8 @@ Public Class FrmMain
         ' A form must stop being top-level before it can sit inside Panel1.
         Frm.TopLevel = False
         Frm.Parent = Panel1
-        Frm.top = 0
-        Frm.left = 0
+        Frm.Top = 0
+        Frm.Left = 0
         Frm.Width = Panel1.Width
         Frm.Height = Panel1.Height
         Frm.Show()
